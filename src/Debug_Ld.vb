@@ -858,15 +858,16 @@ Public Class Debug_Ld
     ''' <param name="DecData">減算データ</param>
     ''' <remarks>ラインデータ、Word値をHEX-PARAからDEC-PARAへ、16進数をDecimal10進数へ変換します</remarks>
     Private Sub WordHexToDec(ByVal HexData As String, ByRef DecData As String)
-        ' A field whose first hex digit is 8 or higher gets "FFFF" in front, so Convert.ToInt32
-        ' reads it as a negative 32-bit value. "FE52" becomes "FFFFFE52", which is -430; "0012"
-        ' stays positive and gives "18". This yields the signed 16-bit value of a four-digit
-        ' field. The output has no leading zeros, and an empty field throws in Substring.
+        ' A field whose first hex digit is 8 or higher is filled up to eight digits with "F", so
+        ' Convert.ToInt32 reads it as a negative 32-bit value. "FE52" becomes "FFFFFE52", which is
+        ' -430, and "FE" becomes "FFFFFFFE", which is -2; "0012" stays positive and gives "18".
+        ' This yields the signed value of a two- or four-digit field. The output has no leading
+        ' zeros, and an empty field throws in Substring.
         Dim HexTmpData As String
         Dim DecTmpData As Integer
 
         If Convert.ToInt32(HexData.Substring(0, 1), 16) >= 8 Then
-            HexTmpData = "FFFF" & HexData
+            HexTmpData = HexData.PadLeft(8, "F"c)
         Else
             HexTmpData = HexData
         End If
