@@ -11,5 +11,5 @@ dotnet build "$here/Um400Logger.vbproj" -nologo -v q -o "$here/bin"
 socat PTY,link=/tmp/um400,raw,echo=0 EXEC:"mono $here/bin/Um400Logger.exe" &
 line=$!
 trap 'kill $line 2>/dev/null || true' EXIT
-while [ ! -e /tmp/um400 ]; do sleep 0.1; done
+while [ ! -e /tmp/um400 ]; do kill -0 $line; sleep 0.1; done
 LD_PRELOAD="$here/bin/ptyshim.so" MONO_IOMAP=all "$@"
