@@ -1,6 +1,6 @@
 ''' <summary>
-''' Values shared across the program. FullPath is the folder the TestData and log folders are
-''' built under; dubs is the copy of the receive pool that UsbRecv keeps, sized like its other
+''' Values shared across the program. FullPath is the folder the TestData folders are built
+''' under; dubs is the copy of the receive pool that UsbRecv keeps, sized like its other
 ''' 257-byte buffers.
 ''' </summary>
 Public Module AllTypeDef

@@ -134,7 +134,7 @@ Public Class Debug_Ld
                 CalculationProgressBar1.Value = 0
                 DebugPanel1.SelectedPanel = CalculationPanel1
                 FileDirDef1 = AllTypeDef.FullPath & "\TestData\Calc"
-                FileNameDef1 = "CalculatData.CVS"
+                FileNameDef1 = "CalculatData.CSV"
                 FileName1.Text = FileNameDef1
                 FileNameSel1 = FileNameDef1
                 DateCheck1.Visible = True
@@ -147,7 +147,7 @@ Public Class Debug_Ld
                 CalculationProgressBar1.Value = 0
                 DebugPanel1.SelectedPanel = CalculationPanel1
                 FileDirDef1 = AllTypeDef.FullPath & "\TestData\Calc"
-                FileNameDef1 = "CalculatData.CVS"
+                FileNameDef1 = "CalculatData.CSV"
                 FileName1.Text = FileNameDef1
                 FileNameSel1 = FileNameDef1
                 DateCheck1.Visible = False
@@ -160,7 +160,7 @@ Public Class Debug_Ld
                 KouseiProgressBar2.Value = 0
                 DebugPanel1.SelectedPanel = KōseidPanel2
                 FileDirDef2 = AllTypeDef.FullPath & "\TestData\Kousei"
-                FileNameDef2 = "KouseiData.CVS"
+                FileNameDef2 = "KouseiData.CSV"
                 FileName2.Text = FileNameDef2
                 FileNameSel2 = FileNameDef2
                 DateCheck2.Visible = True
@@ -173,7 +173,7 @@ Public Class Debug_Ld
                 KouseiProgressBar2.Value = 0
                 DebugPanel1.SelectedPanel = KōseidPanel2
                 FileDirDef2 = AllTypeDef.FullPath & "\TestData\Kousei"
-                FileNameDef2 = "KouseiData.CVS"
+                FileNameDef2 = "KouseiData.CSV"
                 FileName2.Text = FileNameDef2
                 FileNameSel2 = FileNameDef2
                 DateCheck2.Visible = False
@@ -186,7 +186,7 @@ Public Class Debug_Ld
                 HistProgressBar3.Value = 0
                 DebugPanel1.SelectedPanel = LoggerHistPanel3
                 FileDirDef3 = AllTypeDef.FullPath & "\TestData\MeasHist"
-                FileNameDef3 = "historyData.CVS"
+                FileNameDef3 = "historyData.CSV"
                 FileName3.Text = FileNameDef3
                 FileNameSel3 = FileNameDef3
                 DateCheck3.Visible = True
@@ -199,7 +199,7 @@ Public Class Debug_Ld
                 HistProgressBar3.Value = 0
                 DebugPanel1.SelectedPanel = LoggerHistPanel3
                 FileDirDef3 = AllTypeDef.FullPath & "\TestData\MeasHist"
-                FileNameDef3 = "historyData.CVS"
+                FileNameDef3 = "historyData.CSV"
                 FileName3.Text = FileNameDef3
                 FileNameSel3 = FileNameDef3
                 DateCheck3.Visible = False
@@ -212,7 +212,7 @@ Public Class Debug_Ld
                 PointProgressBar4.Value = 0
                 DebugPanel1.SelectedPanel = LoggerPointPanel4
                 FileDirDef4 = AllTypeDef.FullPath & "\TestData\Point"
-                FileNameDef4 = "PointData.CVS"
+                FileNameDef4 = "PointData.CSV"
                 FileName4.Text = FileNameDef4
                 FileNameSel4 = FileNameDef4
                 DateCheck4.Visible = True
@@ -227,7 +227,7 @@ Public Class Debug_Ld
                 PointProgressBar4.Value = 0
                 DebugPanel1.SelectedPanel = LoggerPointPanel4
                 FileDirDef4 = AllTypeDef.FullPath & "\TestData\Point"
-                FileNameDef4 = "PointData.CVS"
+                FileNameDef4 = "PointData.CSV"
                 FileName4.Text = FileNameDef4
                 FileNameSel4 = FileNameDef4
                 DateCheck4.Visible = False
@@ -242,7 +242,7 @@ Public Class Debug_Ld
                 TrendProgressBar5.Value = 0
                 DebugPanel1.SelectedPanel = LoggerTrendPanel5
                 FileDirDef5 = AllTypeDef.FullPath & "\TestData\Trend"
-                FileNameDef5 = "TrendData.CVS"
+                FileNameDef5 = "TrendData.CSV"
                 FileName5.Text = FileNameDef5
                 FileNameSel5 = FileNameDef5
                 DateCheck5.Visible = True
@@ -257,7 +257,7 @@ Public Class Debug_Ld
                 TrendProgressBar5.Value = 0
                 DebugPanel1.SelectedPanel = LoggerTrendPanel5
                 FileDirDef5 = AllTypeDef.FullPath & "\TestData\Trend"
-                FileNameDef5 = "TrendData.CVS"
+                FileNameDef5 = "TrendData.CSV"
                 FileName5.Text = FileNameDef5
                 FileNameSel5 = FileNameDef5
                 DateCheck5.Visible = False
@@ -391,12 +391,14 @@ Public Class Debug_Ld
     End Sub
 
     ''' <summary>
-    ''' e.Error holds any exception that escaped DoWork. The controls are re-enabled either way.
+    ''' e.Error holds any exception that escaped DoWork, which then left the port open, so it is
+    ''' closed here. The controls are re-enabled either way.
     ''' </summary>
     Private Sub BackgroundCalculation1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundCalculation1.RunWorkerCompleted
         If Not (e.Error Is Nothing) Then
             MessageBox.Show(Me, "エラーが発生しました。" & vbCrLf & vbCrLf & e.Error.Message, _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            UsbClose(UsbCloseLabel)
         End If
         Background1_Stop()
     End Sub
@@ -405,6 +407,7 @@ Public Class Debug_Ld
         If Not (e.Error Is Nothing) Then
             MessageBox.Show(Me, "エラーが発生しました。" & vbCrLf & vbCrLf & e.Error.Message, _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            UsbClose(UsbCloseLabel)
         End If
         Background2_Stop()
     End Sub
@@ -413,6 +416,7 @@ Public Class Debug_Ld
         If Not (e.Error Is Nothing) Then
             MessageBox.Show(Me, "エラーが発生しました。" & vbCrLf & vbCrLf & e.Error.Message, _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            UsbClose(UsbCloseLabel)
         End If
         Background3_Stop()
     End Sub
@@ -421,6 +425,7 @@ Public Class Debug_Ld
         If Not (e.Error Is Nothing) Then
             MessageBox.Show(Me, "エラーが発生しました。" & vbCrLf & vbCrLf & e.Error.Message, _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            UsbClose(UsbCloseLabel)
         End If
         Background4_Stop()
     End Sub
@@ -429,6 +434,7 @@ Public Class Debug_Ld
         If Not (e.Error Is Nothing) Then
             MessageBox.Show(Me, "エラーが発生しました。" & vbCrLf & vbCrLf & e.Error.Message, _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            UsbClose(UsbCloseLabel)
         End If
         Background5_Stop()
     End Sub
@@ -2168,10 +2174,11 @@ Public Class Debug_Ld
             SerialPort1.Write(TrfData, 0, TrfNum)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "SerialPort1 送信エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return 1
         End Try
 
-        ' Returns 0 on every path, including after a write exception, which is only shown in a
-        ' message box.
+        ' Returns 0 after a good write, and 1 after a write exception, which the callers take as a
+        ' send error.
         Return 0
     End Function
 
@@ -2385,12 +2392,14 @@ Public Class Debug_Ld
         ' The result starts as File.Exists. A missing file then fails in the StreamReader
         ' constructor, and the catch reports it as well.
         FileWriteCk = File.Exists(ReadFileNameFull)
+        Dim sr As StreamReader = Nothing
         Try
             Dim StrDectData As String
-            Dim sr As New StreamReader(ReadFileNameFull, System.Text.Encoding.GetEncoding("Shift-JIS"))
+            sr = New StreamReader(ReadFileNameFull, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
-            ' An empty line throws in Substring(0, 1), and the catch shows the message and ends
-            ' reading there. The same happens when there are more lines than ReadData holds.
+            ' An empty line throws in Substring(0, 1), and the catch closes the file, shows the
+            ' message and ends reading there. The same happens when there are more lines than
+            ' ReadData holds.
             Do While sr.Peek() > -1
 
                 ' 行を末尾まで読み込む
@@ -2408,6 +2417,7 @@ Public Class Debug_Ld
             sr.Close()
 
         Catch ex As Exception
+            If sr IsNot Nothing Then sr.Close()
             MessageBox.Show(ex.Message, "debug_file エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             FileWriteCk = False
         End Try
@@ -2430,16 +2440,12 @@ Public Class Debug_Ld
             End If
         End If
 
-        ' Overwrites the shared AllTypeDef.FullPath with the current directory. The next
-        ' SelDebugPro and FileNameCreate build their paths from this value.
-        AllTypeDef.FullPath = FullPass
-
         ' 現在の日付を文字列に変換
         Dim DateStr As String = dtn.ToString("yyyy/MM/dd HH:mm:ss")
 
         ' The "yyyy/MM/dd HH:mm:ss" text is cut by position: 0-3 is the year, 5-6 the month and
         ' 8-9 the day.
-        FileDirectory = AllTypeDef.FullPath & "\Debug_Usb_Log\" & DateStr.Substring(0, 4) & "\" & DateStr.Substring(5, 2) & "\"
+        FileDirectory = FullPass & "\Debug_Usb_Log\" & DateStr.Substring(0, 4) & "\" & DateStr.Substring(5, 2) & "\"
 
         If Directory.Exists(FileDirectory) = False Then
             ' フォルダ作成
@@ -2482,13 +2488,11 @@ Public Class Debug_Ld
         Dim Str2Len As Integer = Len(Str2)
 
         If Debug_Ld_LogSw = 1 Then
-            ' Overwrites the shared AllTypeDef.FullPath, just as UsbLogWriteProCont does.
-            AllTypeDef.FullPath = FullPass
             Try
                 ' 現在の日付を文字列に変換
                 Dim DateStr As String = dtn.ToString("yyyy/MM/dd HH:mm:ss")
 
-                FileDirectory = AllTypeDef.FullPath & "\Debug_Ld_Log\" & DateStr.Substring(0, 4) & "\" & DateStr.Substring(5, 2) & "\"
+                FileDirectory = FullPass & "\Debug_Ld_Log\" & DateStr.Substring(0, 4) & "\" & DateStr.Substring(5, 2) & "\"
 
                 If Directory.Exists(FileDirectory) = False Then
                     ' フォルダ作成
