@@ -27,7 +27,7 @@ Partial Class Debug_Ld
         Me.DebugDataSelect = New System.Windows.Forms.ComboBox()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.BackgroundCalculation1 = New System.ComponentModel.BackgroundWorker()
-        Me.BackgroundKōseid2 = New System.ComponentModel.BackgroundWorker()
+        Me.BackgroundKousei2 = New System.ComponentModel.BackgroundWorker()
         Me.BackgroundLoggerHist3 = New System.ComponentModel.BackgroundWorker()
         Me.SerialPort1 = New System.IO.Ports.SerialPort(Me.components)
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
@@ -63,7 +63,7 @@ Partial Class Debug_Ld
         Me.FileLabel1 = New System.Windows.Forms.Label()
         Me.CalculationProgressBar1 = New System.Windows.Forms.ProgressBar()
         Me.CalculationDataLoad = New System.Windows.Forms.Button()
-        Me.KōseidPanel2 = New UM400_Data_Load.Controls.ManagedPanel()
+        Me.KouseiPanel2 = New UM400_Data_Load.Controls.ManagedPanel()
         Me.DateCheck2 = New System.Windows.Forms.CheckBox()
         Me.FileSel2 = New System.Windows.Forms.Button()
         Me.FileName2 = New System.Windows.Forms.TextBox()
@@ -85,7 +85,7 @@ Partial Class Debug_Ld
         CType(Me.TrendStop, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.TrendStart, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.CalculationPanel1.SuspendLayout()
-        Me.KōseidPanel2.SuspendLayout()
+        Me.KouseiPanel2.SuspendLayout()
         Me.LoggerHistPanel3.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -113,10 +113,10 @@ Partial Class Debug_Ld
         Me.BackgroundCalculation1.WorkerReportsProgress = True
         Me.BackgroundCalculation1.WorkerSupportsCancellation = True
         '
-        'BackgroundKōseid2
+        'BackgroundKousei2
         '
-        Me.BackgroundKōseid2.WorkerReportsProgress = True
-        Me.BackgroundKōseid2.WorkerSupportsCancellation = True
+        Me.BackgroundKousei2.WorkerReportsProgress = True
+        Me.BackgroundKousei2.WorkerSupportsCancellation = True
         '
         'BackgroundLoggerHist3
         '
@@ -149,7 +149,7 @@ Partial Class Debug_Ld
         Me.DebugPanel1.Controls.Add(Me.LoggerPointPanel4)
         Me.DebugPanel1.Controls.Add(Me.LoggerTrendPanel5)
         Me.DebugPanel1.Controls.Add(Me.CalculationPanel1)
-        Me.DebugPanel1.Controls.Add(Me.KōseidPanel2)
+        Me.DebugPanel1.Controls.Add(Me.KouseiPanel2)
         Me.DebugPanel1.Controls.Add(Me.LoggerHistPanel3)
         Me.DebugPanel1.Location = New System.Drawing.Point(0, 35)
         Me.DebugPanel1.Name = "DebugPanel1"
@@ -447,18 +447,18 @@ Partial Class Debug_Ld
         Me.CalculationDataLoad.Text = "全演算用係数読み出し"
         Me.CalculationDataLoad.UseVisualStyleBackColor = True
         '
-        'KōseidPanel2
+        'KouseiPanel2
         '
-        Me.KōseidPanel2.Controls.Add(Me.DateCheck2)
-        Me.KōseidPanel2.Controls.Add(Me.FileSel2)
-        Me.KōseidPanel2.Controls.Add(Me.FileName2)
-        Me.KōseidPanel2.Controls.Add(Me.FileLabel2)
-        Me.KōseidPanel2.Controls.Add(Me.KouseiProgressBar2)
-        Me.KōseidPanel2.Controls.Add(Me.KouseiLoad)
-        Me.KōseidPanel2.Location = New System.Drawing.Point(0, 0)
-        Me.KōseidPanel2.Name = "KōseidPanel2"
-        Me.KōseidPanel2.Size = New System.Drawing.Size(0, 0)
-        Me.KōseidPanel2.Text = "KōseiPanel2"
+        Me.KouseiPanel2.Controls.Add(Me.DateCheck2)
+        Me.KouseiPanel2.Controls.Add(Me.FileSel2)
+        Me.KouseiPanel2.Controls.Add(Me.FileName2)
+        Me.KouseiPanel2.Controls.Add(Me.FileLabel2)
+        Me.KouseiPanel2.Controls.Add(Me.KouseiProgressBar2)
+        Me.KouseiPanel2.Controls.Add(Me.KouseiLoad)
+        Me.KouseiPanel2.Location = New System.Drawing.Point(0, 0)
+        Me.KouseiPanel2.Name = "KouseiPanel2"
+        Me.KouseiPanel2.Size = New System.Drawing.Size(0, 0)
+        Me.KouseiPanel2.Text = "KouseiPanel2"
         '
         'DateCheck2
         '
@@ -605,8 +605,8 @@ Partial Class Debug_Ld
         CType(Me.TrendStart, System.ComponentModel.ISupportInitialize).EndInit()
         Me.CalculationPanel1.ResumeLayout(False)
         Me.CalculationPanel1.PerformLayout()
-        Me.KōseidPanel2.ResumeLayout(False)
-        Me.KōseidPanel2.PerformLayout()
+        Me.KouseiPanel2.ResumeLayout(False)
+        Me.KouseiPanel2.PerformLayout()
         Me.LoggerHistPanel3.ResumeLayout(False)
         Me.LoggerHistPanel3.PerformLayout()
         Me.ResumeLayout(False)
@@ -621,9 +621,9 @@ Partial Class Debug_Ld
     Friend WithEvents CalculationPanel1 As UM400_Data_Load.Controls.ManagedPanel
     Friend WithEvents CalculationProgressBar1 As ProgressBar
     Friend WithEvents CalculationDataLoad As Button
-    Friend WithEvents KōseidPanel2 As UM400_Data_Load.Controls.ManagedPanel
+    Friend WithEvents KouseiPanel2 As UM400_Data_Load.Controls.ManagedPanel
     Friend WithEvents BackgroundCalculation1 As System.ComponentModel.BackgroundWorker
-    Friend WithEvents BackgroundKōseid2 As System.ComponentModel.BackgroundWorker
+    Friend WithEvents BackgroundKousei2 As System.ComponentModel.BackgroundWorker
     Friend WithEvents BackgroundLoggerHist3 As System.ComponentModel.BackgroundWorker
     Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
     Friend WithEvents LoggerHistPanel3 As UM400_Data_Load.Controls.ManagedPanel

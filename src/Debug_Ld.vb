@@ -23,7 +23,7 @@ Public Class Debug_Ld
     Private Const TimeCk As Integer = 100  'リリースモード
 
     ''' <summary>
-    ''' Log tags only. The operations add 10 or 20 to an operation label, so KōseiReadLabel + 10
+    ''' Log tags only. The operations add 10 or 20 to an operation label, so KouseiReadLabel + 10
     ''' gives 12.
     ''' </summary>
     Private Const UsbOpenLabel As Integer = 10
@@ -34,8 +34,8 @@ Public Class Debug_Ld
     ''' </summary>
     Private Const CalculationReadLabel As Integer = 0
     Private Const CalculationWriteLabel As Integer = 1
-    Private Const KōseiReadLabel As Integer = 2
-    Private Const KōseiWriteLabel As Integer = 3
+    Private Const KouseiReadLabel As Integer = 2
+    Private Const KouseiWriteLabel As Integer = 3
     Private Const LoggerHistrReadLabel As Integer = 4
     Private Const LoggerHistrWriteLabel As Integer = 5
     Private Const LoggerPointReadLabel As Integer = 6
@@ -158,27 +158,27 @@ Public Class Debug_Ld
                 KouseiLoad.Text = "全校正データ読み出し"
                 FileLabel2.Text = "読み出しファイル名"
                 KouseiProgressBar2.Value = 0
-                DebugPanel1.SelectedPanel = KōseidPanel2
+                DebugPanel1.SelectedPanel = KouseiPanel2
                 FileDirDef2 = AllTypeDef.FullPath & "\TestData\Kousei"
                 FileNameDef2 = "KouseiData.CSV"
                 FileName2.Text = FileNameDef2
                 FileNameSel2 = FileNameDef2
                 DateCheck2.Visible = True
                 ReadWriteFg = FileWrite
-                SelProNo = KōseiReadLabel
+                SelProNo = KouseiReadLabel
             Case "17,"
                 '+++++++++++++++++++++++++++++++++++++++++++++++
                 KouseiLoad.Text = "全校正データ書き込み"
                 FileLabel2.Text = "書き込みファイル名"
                 KouseiProgressBar2.Value = 0
-                DebugPanel1.SelectedPanel = KōseidPanel2
+                DebugPanel1.SelectedPanel = KouseiPanel2
                 FileDirDef2 = AllTypeDef.FullPath & "\TestData\Kousei"
                 FileNameDef2 = "KouseiData.CSV"
                 FileName2.Text = FileNameDef2
                 FileNameSel2 = FileNameDef2
                 DateCheck2.Visible = False
                 ReadWriteFg = FileRead
-                SelProNo = KōseiWriteLabel
+                SelProNo = KouseiWriteLabel
             Case "18,"
                 '+++++++++++++++++++++++++++++++++++++++++++++++
                 HistLoad.Text = "全ロガー測定履歴データ読み出し"
@@ -320,7 +320,7 @@ Public Class Debug_Ld
         KouseiLoad.Enabled = False
         DebugDataSelect.Enabled = False
         FileSel2.Enabled = False
-        BackgroundKōseid2.RunWorkerAsync()
+        BackgroundKousei2.RunWorkerAsync()
     End Sub
 
     Private Sub HistLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HistLoad.Click
@@ -403,7 +403,7 @@ Public Class Debug_Ld
         Background1_Stop()
     End Sub
 
-    Private Sub BackgroundKōseid2_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundKōseid2.RunWorkerCompleted
+    Private Sub BackgroundKousei2_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundKousei2.RunWorkerCompleted
         If Not (e.Error Is Nothing) Then
             MessageBox.Show(Me, "エラーが発生しました。" & vbCrLf & vbCrLf & e.Error.Message, _
                 "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -450,13 +450,13 @@ Public Class Debug_Ld
         BackgroundCalculation1.CancelAsync()
     End Sub
 
-    Private Sub BackgroundKōseid2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundKōseid2.DoWork
-        If SelProNo = KōseiReadLabel Then
-            KōseiDataRead()
+    Private Sub BackgroundKousei2_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundKousei2.DoWork
+        If SelProNo = KouseiReadLabel Then
+            KouseiDataRead()
         Else
-            KōseiDataWrite()
+            KouseiDataWrite()
         End If
-        BackgroundKōseid2.CancelAsync()
+        BackgroundKousei2.CancelAsync()
     End Sub
 
     Private Sub BackgroundLoggerHistr3_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundLoggerHist3.DoWork
@@ -516,7 +516,7 @@ Public Class Debug_Ld
     ''' <summary>
     ''' Same message protocol as BackgroundCalculation1_ProgressChanged.
     ''' </summary>
-    Private Sub BackgroundKōseid2_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundKōseid2.ProgressChanged
+    Private Sub BackgroundKousei2_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundKousei2.ProgressChanged
         Dim MesAy(0 To 8) As String
         MesAy = e.UserState
         Select Case e.ProgressPercentage
@@ -990,7 +990,7 @@ Public Class Debug_Ld
         Calculate1BarDsp(TimeCk)
     End Sub
 
-    Private Sub KōseiDataRead()
+    Private Sub KouseiDataRead()
         Dim RetryFlag As Integer
         Dim DataLength As Integer
         Dim RecvNum As Integer
@@ -1005,8 +1005,8 @@ Public Class Debug_Ld
 
         ProcessFileName2 = FileDirDef2 & "\" & FileNameSel2
 
-        Kōseid2BarDsp(0)
-        UsbOpen(KōseiReadLabel + 10)
+        Kousei2BarDsp(0)
+        UsbOpen(KouseiReadLabel + 10)
         Thread.Sleep(TimeCk)
         For I = 0 To CalculateDataMax
             Dim CommandData As Byte() = New Byte(0 To 256) {}
@@ -1046,20 +1046,20 @@ Public Class Debug_Ld
                 Exit For
             End If
             ' 1.9791666... is 95 / 48, so the bar reaches 93 at the last record.
-            Kōseid2BarDsp(1.9791666666666667 * I)
+            Kousei2BarDsp(1.9791666666666667 * I)
         Next
-        UsbClose(KōseiReadLabel + 20)
-        Kōseid2BarDsp(96)
+        UsbClose(KouseiReadLabel + 20)
+        Kousei2BarDsp(96)
         If RecvPooling = True Then
             Dim FileCheck As Boolean = DebugDataFileWrite(ProcessFileName2, RecvByteDataAy, CalculateDataMax + 1)
             If Not (FileCheck) Then
                 MessageBox.Show("受信データ書き込みエラー", "ファイルエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
-        Kōseid2BarDsp(TimeCk)
+        Kousei2BarDsp(TimeCk)
     End Sub
 
-    Private Sub KōseiDataWrite()
+    Private Sub KouseiDataWrite()
         Dim RetryFlag As Integer
         Dim DataLength As Integer
         Dim RecvNum As Integer
@@ -1078,7 +1078,7 @@ Public Class Debug_Ld
         UsbOpen(CalculationWriteLabel + 10)
         Thread.Sleep(TimeCk)
 
-        Kōseid2BarDsp(0)
+        Kousei2BarDsp(0)
         For I = 0 To CalculateDataMax - 1
             Dim WkPool(0 To 256) As Byte
             Dim SendCommandDsp As String = ""
@@ -1113,10 +1113,10 @@ Public Class Debug_Ld
                 MessageBox.Show("ＵＳＢ受信タイムアウト", "受信エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit For
             End If
-            Kōseid2BarDsp(99 / ReadDataMax * I)
+            Kousei2BarDsp(99 / ReadDataMax * I)
         Next
-        UsbClose(KōseiWriteLabel + 20)
-        Kōseid2BarDsp(TimeCk)
+        UsbClose(KouseiWriteLabel + 20)
+        Kousei2BarDsp(TimeCk)
     End Sub
 
     Private Sub LoggerHistrDataRead()
@@ -1785,15 +1785,15 @@ Public Class Debug_Ld
         Me.BackgroundCalculation1.ReportProgress(ReportKey, WkMes)
     End Sub
 
-    Private Sub Kōseid2BarDsp(ByVal BarData As Integer)
+    Private Sub Kousei2BarDsp(ByVal BarData As Integer)
         Dim ReportKey As Integer
         Dim WkMes(8) As String
         ReportKey = 0
         WkMes(0) = BarData.ToString
-        Me.BackgroundKōseid2.ReportProgress(ReportKey, WkMes)
+        Me.BackgroundKousei2.ReportProgress(ReportKey, WkMes)
     End Sub
 
-    Private Sub Kōseid2MesgDsp( _
+    Private Sub Kousei2MesgDsp( _
                                     ByVal Mes1 As String, _
                                     ByVal Mes2 As String, _
                                     ByVal Mes3 As String, _
@@ -1811,15 +1811,15 @@ Public Class Debug_Ld
         WkMes(4) = Mes5
         WkMes(5) = Mes6
         WkMes(6) = Mes7
-        Me.BackgroundKōseid2.ReportProgress(ReportKey, WkMes)
+        Me.BackgroundKousei2.ReportProgress(ReportKey, WkMes)
     End Sub
 
-    Private Sub Kōseid2LabelDsp(ByVal Mes1 As String)
+    Private Sub Kousei2LabelDsp(ByVal Mes1 As String)
         Dim ReportKey As Integer
         Dim WkMes(8) As String
         ReportKey = 2
         WkMes(0) = Mes1
-        Me.BackgroundKōseid2.ReportProgress(ReportKey, WkMes)
+        Me.BackgroundKousei2.ReportProgress(ReportKey, WkMes)
     End Sub
 
     Private Sub history3BarDsp(ByVal BarData As Integer)
