@@ -36,8 +36,8 @@ Public Class Debug_Ld
     Private Const CalculationWriteLabel As Integer = 1
     Private Const KouseiReadLabel As Integer = 2
     Private Const KouseiWriteLabel As Integer = 3
-    Private Const LoggerHistrReadLabel As Integer = 4
-    Private Const LoggerHistrWriteLabel As Integer = 5
+    Private Const LoggerHistReadLabel As Integer = 4
+    Private Const LoggerHistWriteLabel As Integer = 5
     Private Const LoggerPointReadLabel As Integer = 6
     Private Const LoggerPointWriteLabel As Integer = 7
     Private Const LoggerTrendReadLabel As Integer = 8
@@ -191,7 +191,7 @@ Public Class Debug_Ld
                 FileNameSel3 = FileNameDef3
                 DateCheck3.Visible = True
                 ReadWriteFg = FileWrite
-                SelProNo = LoggerHistrReadLabel
+                SelProNo = LoggerHistReadLabel
             Case "19,"
                 '+++++++++++++++++++++++++++++++++++++++++++++++
                 HistLoad.Text = "全ロガー測定履歴データ書き込み"
@@ -204,7 +204,7 @@ Public Class Debug_Ld
                 FileNameSel3 = FileNameDef3
                 DateCheck3.Visible = False
                 ReadWriteFg = FileRead
-                SelProNo = LoggerHistrWriteLabel
+                SelProNo = LoggerHistWriteLabel
             Case "01,", "10,"
                 '+++++++++++++++++++++++++++++++++++++++++++++++
                 PointLoad.Text = "ポイント測定データ読み出し"
@@ -459,11 +459,11 @@ Public Class Debug_Ld
         BackgroundKousei2.CancelAsync()
     End Sub
 
-    Private Sub BackgroundLoggerHistr3_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundLoggerHist3.DoWork
-        If SelProNo = LoggerHistrReadLabel Then
-            LoggerHistrDataRead()
+    Private Sub BackgroundLoggerHist3_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundLoggerHist3.DoWork
+        If SelProNo = LoggerHistReadLabel Then
+            LoggerHistDataRead()
         Else
-            LoggerHistrDataWrite()
+            LoggerHistDataWrite()
         End If
         BackgroundLoggerHist3.CancelAsync()
     End Sub
@@ -643,8 +643,8 @@ Public Class Debug_Ld
             Dim RecvResultCode As String = ""
             ' The record number I + 1 in four digits, so the first record is "0001". The command
             ' stays at seven characters while numbers remain below 10000.
-            Dim CommandNumer As String = (I + 1).ToString("D4")
-            Dim CommdSnd As String = "DRC" & CommandNumer.Substring(0, 4)
+            Dim CommandNumber As String = (I + 1).ToString("D4")
+            Dim CommdSnd As String = "DRC" & CommandNumber.Substring(0, 4)
             ' DataMaxSet 5 allows up to six attempts per record. The loop leaves early once a
             ' reply with the matching prefix arrives.
             For J = 0 To DataMaxSet
@@ -673,7 +673,7 @@ Public Class Debug_Ld
                         ' is sent again.
                         If RecvResultCode.Substring(0, 3) = "DRC" Then
                             Dim LineAry As String = RecvResultCode.Substring(3)
-                            LinehexToDec(LineAry, RecvByteDataAy(I))
+                            LineHexToDec(LineAry, RecvByteDataAy(I))
                             Exit For
                         End If
                     End If
@@ -723,7 +723,7 @@ Public Class Debug_Ld
     ''' 'TAB-PARA="        2,"      （←アラインメント）
     ''' '↑TAB文字は、演算式のあるブロックが、ワード数を１とするとと何ワードであるかを表します。
     ''' </remarks>
-    Private Sub LinehexToDec(ByVal LineHexStr As String, ByRef LineDecStr As String)
+    Private Sub LineHexToDec(ByVal LineHexStr As String, ByRef LineDecStr As String)
         ' Turns a received line, minus its three-letter prefix, into the file form. The first
         ' field is kept as it is and every other field goes through WordHexToDec, so
         ' "0001,0012,FE52" becomes "0001,18,-430".
@@ -1011,8 +1011,8 @@ Public Class Debug_Ld
         For I = 0 To CalculateDataMax
             Dim CommandData As Byte() = New Byte(0 To 256) {}
             Dim RecvResultCode As String = ""
-            Dim CommandNumer As String = (I + 1).ToString("D4")
-            Dim CommdSnd As String = "DRK" & CommandNumer.Substring(0, 4)
+            Dim CommandNumber As String = (I + 1).ToString("D4")
+            Dim CommdSnd As String = "DRK" & CommandNumber.Substring(0, 4)
             For J = 0 To DataMaxSet
                 RetryFlag = TrfPro(CommdSnd, Len(CommdSnd))
                 '   ２）　ＵＳＢ受信
@@ -1030,7 +1030,7 @@ Public Class Debug_Ld
                         RecvResultCode = System.Text.Encoding.GetEncoding(20127).GetString(CommandData).Substring(0, 50)
                         If RecvResultCode.Substring(0, 3) = "DRK" Then
                             Dim LineAry As String = RecvResultCode.Substring(3)
-                            LinehexToDec(LineAry, RecvByteDataAy(I))
+                            LineHexToDec(LineAry, RecvByteDataAy(I))
                             Exit For
                         End If
                     End If
@@ -1119,7 +1119,7 @@ Public Class Debug_Ld
         Kousei2BarDsp(TimeCk)
     End Sub
 
-    Private Sub LoggerHistrDataRead()
+    Private Sub LoggerHistDataRead()
         Dim RetryFlag As Integer
         Dim DataLength As Integer
         Dim RecvNum As Integer
@@ -1134,14 +1134,14 @@ Public Class Debug_Ld
 
         ProcessFileName3 = FileDirDef3 & "\" & FileNameSel3
 
-        history3BarDsp(0)
-        UsbOpen(LoggerHistrReadLabel + 10)
+        History3BarDsp(0)
+        UsbOpen(LoggerHistReadLabel + 10)
         Thread.Sleep(TimeCk)
         For I = 0 To CalculateDataMax
             Dim CommandData As Byte() = New Byte(0 To 256) {}
             Dim RecvResultCode As String = ""
-            Dim CommandNumer As String = (I + 1).ToString("D4")
-            Dim CommdSnd As String = "DRH" & CommandNumer.Substring(0, 4)
+            Dim CommandNumber As String = (I + 1).ToString("D4")
+            Dim CommdSnd As String = "DRH" & CommandNumber.Substring(0, 4)
             For J = 0 To DataMaxSet
                 RetryFlag = TrfPro(CommdSnd, Len(CommdSnd))
                 '   ２）　ＵＳＢ受信
@@ -1158,7 +1158,7 @@ Public Class Debug_Ld
                         RecvResultCode = System.Text.Encoding.GetEncoding(20127).GetString(CommandData).Substring(0, 50)
                         If RecvResultCode.Substring(0, 3) = "DRH" Then
                             Dim LineAry As String = RecvResultCode.Substring(3)
-                            LinehexToDec(LineAry, RecvByteDataAy(I))
+                            LineHexToDec(LineAry, RecvByteDataAy(I))
                             Exit For
                         End If
                     End If
@@ -1173,20 +1173,20 @@ Public Class Debug_Ld
                 RecvPooling = False
                 Exit For
             End If
-            history3BarDsp(0.7421875 * I)
+            History3BarDsp(0.7421875 * I)
         Next
-        UsbClose(LoggerHistrWriteLabel + 20)
-        history3BarDsp(96)
+        UsbClose(LoggerHistWriteLabel + 20)
+        History3BarDsp(96)
         If RecvPooling = True Then
             Dim FileCheck As Boolean = DebugDataFileWrite(ProcessFileName3, RecvByteDataAy, CalculateDataMax + 1)
             If Not (FileCheck) Then
                 MessageBox.Show("受信データ書き込みエラー", "ファイルエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
-        history3BarDsp(TimeCk)
+        History3BarDsp(TimeCk)
     End Sub
 
-    Private Sub LoggerHistrDataWrite()
+    Private Sub LoggerHistDataWrite()
         Dim RetryFlag As Integer
         Dim DataLength As Integer
         Dim RecvNum As Integer
@@ -1203,7 +1203,7 @@ Public Class Debug_Ld
         Dim CalculateDataMax As Integer = ReadDataMax
 
         UsbOpen(CalculationWriteLabel + 10)
-        history3BarDsp(0)
+        History3BarDsp(0)
         Thread.Sleep(TimeCk)
         For I = 0 To CalculateDataMax - 1
             Dim WkPool(0 To 256) As Byte
@@ -1239,10 +1239,10 @@ Public Class Debug_Ld
                 MessageBox.Show("ＵＳＢ受信タイムアウト", "受信エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit For
             End If
-            history3BarDsp(99 / ReadDataMax * I)
+            History3BarDsp(99 / ReadDataMax * I)
         Next
-        UsbClose(LoggerHistrWriteLabel + 20)
-        history3BarDsp(TimeCk)
+        UsbClose(LoggerHistWriteLabel + 20)
+        History3BarDsp(TimeCk)
     End Sub
 
     Private Sub LoggerPointDataRead()
@@ -1276,8 +1276,8 @@ Public Class Debug_Ld
             If I < PointStop.Value Or I >= PointDataMax Then
                 Dim CommandData As Byte() = New Byte(0 To 256) {}
                 Dim RecvResultCode As String = ""
-                Dim CommandNumer As String = (I + 1).ToString("D4")
-                Dim CommdSnd As String = "DRP" & CommandNumer.Substring(0, 4)
+                Dim CommandNumber As String = (I + 1).ToString("D4")
+                Dim CommdSnd As String = "DRP" & CommandNumber.Substring(0, 4)
                 For J = 0 To DataMaxSet
                     RetryFlag = TrfPro(CommdSnd, Len(CommdSnd))
                     '   ２）　ＵＳＢ受信
@@ -1294,7 +1294,7 @@ Public Class Debug_Ld
                                 Dim LineAry As String = RecvResultCode.Substring(3)
                                 ' PointNum packs the results from index 0 onward, so the file
                                 ' lines follow the read order whatever Start is.
-                                LinehexToDec(LineAry, RecvByteDataAy(PointNum))
+                                LineHexToDec(LineAry, RecvByteDataAy(PointNum))
                                 Exit For
                             End If
                         End If
@@ -1412,8 +1412,8 @@ Public Class Debug_Ld
             If I < TrendStop.Value Or I >= TrendDataMax Then
                 Dim CommandData As Byte() = New Byte(0 To 256) {}
                 Dim RecvResultCode As String = ""
-                Dim CommandNumer As String = (I + 1).ToString("D4")
-                Dim CommdSnd As String = "DRT" & CommandNumer.Substring(0, 4)
+                Dim CommandNumber As String = (I + 1).ToString("D4")
+                Dim CommdSnd As String = "DRT" & CommandNumber.Substring(0, 4)
                 For J = 0 To DataMaxSet
                     RetryFlag = TrfPro(CommdSnd, Len(CommdSnd))
                     '   ２）　ＵＳＢ受信
@@ -1429,7 +1429,7 @@ Public Class Debug_Ld
                             RecvResultCode = System.Text.Encoding.GetEncoding(20127).GetString(CommandData).Substring(0, 50)
                             If RecvResultCode.Substring(0, 3) = "DRT" Then
                                 Dim LineAry As String = RecvResultCode.Substring(3)
-                                LinehexToDec(LineAry, RecvByteDataAy(PointNum))
+                                LineHexToDec(LineAry, RecvByteDataAy(PointNum))
                                 Exit For
                             End If
                         End If
@@ -1822,7 +1822,7 @@ Public Class Debug_Ld
         Me.BackgroundKousei2.ReportProgress(ReportKey, WkMes)
     End Sub
 
-    Private Sub history3BarDsp(ByVal BarData As Integer)
+    Private Sub History3BarDsp(ByVal BarData As Integer)
         Dim ReportKey As Integer
         Dim WkMes(8) As String
         ReportKey = 0
@@ -1830,7 +1830,7 @@ Public Class Debug_Ld
         Me.BackgroundLoggerHist3.ReportProgress(ReportKey, WkMes)
     End Sub
 
-    Private Sub history3MesgDsp( _
+    Private Sub History3MesgDsp( _
                                     ByVal Mes1 As String, _
                                     ByVal Mes2 As String, _
                                     ByVal Mes3 As String, _
@@ -1851,7 +1851,7 @@ Public Class Debug_Ld
         Me.BackgroundLoggerHist3.ReportProgress(ReportKey, WkMes)
     End Sub
 
-    Private Sub history3LabelDsp(ByVal Mes1 As String)
+    Private Sub History3LabelDsp(ByVal Mes1 As String)
         Dim ReportKey As Integer
         Dim WkMes(8) As String
         ReportKey = 2
