@@ -619,14 +619,13 @@ Public Class Debug_Ld
     ''' </summary>
     Private Sub CalculationDataRead()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RecvPooling As Boolean = True
         Dim RcvTimeOutSet As Integer = 15000
         Dim DataMaxSet As Integer = 5
-        Dim I, J, K, L As Integer
+        Dim I, J, K As Integer
         Dim RecvByteDataAy(0 To 129) As String
         Dim CalculateDataMax As Integer = 128
 
@@ -928,12 +927,10 @@ Public Class Debug_Ld
     ''' </summary>
     Private Sub CalculationDataWrite()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RcvTimeOutSet As Integer = 15000
-        Dim DataMaxSet As Integer = 16
         Dim I, J As Integer
         Dim ReadDataMax As Integer
         Dim SendByteDataAy(0 To 146) As String
@@ -992,14 +989,13 @@ Public Class Debug_Ld
 
     Private Sub KouseiDataRead()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RecvPooling As Boolean = True
         Dim RcvTimeOutSet As Integer = 15000
         Dim DataMaxSet As Integer = 5
-        Dim I, J, K, L As Integer
+        Dim I, J, K As Integer
         Dim RecvByteDataAy(0 To 49) As String
         Dim CalculateDataMax As Integer = 47
 
@@ -1061,12 +1057,10 @@ Public Class Debug_Ld
 
     Private Sub KouseiDataWrite()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RcvTimeOutSet As Integer = 15000
-        Dim DataMaxSet As Integer = 16
         Dim I, J As Integer
         Dim ReadDataMax As Integer
         Dim SendByteDataAy(0 To 66) As String
@@ -1121,14 +1115,13 @@ Public Class Debug_Ld
 
     Private Sub LoggerHistDataRead()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RecvPooling As Boolean = True
         Dim RcvTimeOutSet As Integer = 15000
         Dim DataMaxSet As Integer = 5
-        Dim I, J, K, L As Integer
+        Dim I, J, K As Integer
         Dim RecvByteDataAy(0 To 129) As String
         Dim CalculateDataMax As Integer = 127
 
@@ -1188,12 +1181,10 @@ Public Class Debug_Ld
 
     Private Sub LoggerHistDataWrite()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RcvTimeOutSet As Integer = 15000
-        Dim DataMaxSet As Integer = 16
         Dim I, J As Integer
         Dim ReadDataMax As Integer
         Dim SendByteDataAy(0 To 146) As String
@@ -1247,14 +1238,13 @@ Public Class Debug_Ld
 
     Private Sub LoggerPointDataRead()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RecvPooling As Boolean = True
         Dim RcvTimeOutSet As Integer = 15000
         Dim DataMaxSet As Integer = 5
-        Dim I, J, K, L As Integer
+        Dim I, J, K As Integer
         Dim RecvByteDataAy(0 To 3031) As String
         Dim PointMax As Integer
         Dim PointNum As Integer
@@ -1327,12 +1317,10 @@ Public Class Debug_Ld
 
     Private Sub LoggerPointDataWrite()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RcvTimeOutSet As Integer = 15000
-        Dim DataMaxSet As Integer = 16
         Dim I, J As Integer
         Dim ReadDataMax As Integer
         Dim SendByteDataAy(0 To 3042) As String
@@ -1385,14 +1373,13 @@ Public Class Debug_Ld
 
     Private Sub LoggerTrendDataRead()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RecvPooling As Boolean = True
         Dim RcvTimeOutSet As Integer = 15000
         Dim DataMaxSet As Integer = 5
-        Dim I, J, K, L As Integer
+        Dim I, J, K As Integer
         Dim RecvByteDataAy(0 To 5011) As String
         Dim PointMax As Integer
         Dim PointNum As Integer
@@ -1461,12 +1448,10 @@ Public Class Debug_Ld
 
     Private Sub LoggerTrendDataWrite()
         Dim RetryFlag As Integer
-        Dim DataLength As Integer
         Dim RecvNum As Integer
         Dim ReadPro As Integer
         Dim RecvData(0 To 256) As Byte
         Dim RcvTimeOutSet As Integer = 15000
-        Dim DataMaxSet As Integer = 16
         Dim I, J As Integer
         Dim ReadDataMax As Integer
         Dim SendByteDataAy(0 To 5026) As String
@@ -2162,7 +2147,6 @@ Public Class Debug_Ld
 
     Private Function UsbTrf(ByVal TrfData() As Byte, ByVal TrfNum As Integer) As Integer
 
-        Dim CmdCode As Byte = TrfData(0)
         ' Logs "TRF:" plus exactly the frame bytes. Decoding all 257 bytes gives 257 characters,
         ' and the length TrfNum + 4 trims this to the header and the frame. That holds as long as
         ' each byte decodes to one character.
@@ -2198,7 +2182,7 @@ Public Class Debug_Ld
         Dim RecvCmdData As Byte() = New Byte(0 To 256) {}
         Dim RecvTotal, RecvDataNum As Long
         Dim RecvBufferNum, RecvByte As Long
-        Dim RecvCheck, RecvDataPoolNum As Integer
+        Dim RecvCheck As Integer
         Dim RetryNumber As Integer
         Dim sw As New Stopwatch
 
