@@ -492,8 +492,7 @@ Public Class Debug_Ld
     ''' "6", which picks the MessageBox.Show overload, and the arguments follow from MesAy(1) on.
     ''' </summary>
     Private Sub BackgroundCalculation1_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundCalculation1.ProgressChanged
-        Dim MesAy(0 To 8) As String
-        MesAy = e.UserState
+        Dim MesAy() As String = e.UserState
         Select Case e.ProgressPercentage
             Case 0 'プログレスバー表示
                 'プログレスバー
@@ -517,8 +516,7 @@ Public Class Debug_Ld
     ''' Same message protocol as BackgroundCalculation1_ProgressChanged.
     ''' </summary>
     Private Sub BackgroundKousei2_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundKousei2.ProgressChanged
-        Dim MesAy(0 To 8) As String
-        MesAy = e.UserState
+        Dim MesAy() As String = e.UserState
         Select Case e.ProgressPercentage
             Case 0 'プログレスバー表示
                 'プログレスバー
@@ -542,8 +540,7 @@ Public Class Debug_Ld
     ''' Same message protocol as BackgroundCalculation1_ProgressChanged.
     ''' </summary>
     Private Sub BackgroundLoggerHist3_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundLoggerHist3.ProgressChanged
-        Dim MesAy(0 To 8) As String
-        MesAy = e.UserState
+        Dim MesAy() As String = e.UserState
         Select Case e.ProgressPercentage
             Case 0 'プログレスバー表示
                 'プログレスバー
@@ -567,8 +564,7 @@ Public Class Debug_Ld
     ''' Same message protocol as BackgroundCalculation1_ProgressChanged.
     ''' </summary>
     Private Sub BackgroundLoggerPoint4_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundLoggerPoint4.ProgressChanged
-        Dim MesAy(0 To 8) As String
-        MesAy = e.UserState
+        Dim MesAy() As String = e.UserState
         Select Case e.ProgressPercentage
             Case 0 'プログレスバー表示
                 'プログレスバー
@@ -592,8 +588,7 @@ Public Class Debug_Ld
     ''' Same message protocol as BackgroundCalculation1_ProgressChanged.
     ''' </summary>
     Private Sub BackgroundLoggerTrend5_ProgressChanged(ByVal sender As System.Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundLoggerTrend5.ProgressChanged
-        Dim MesAy(0 To 8) As String
-        MesAy = e.UserState
+        Dim MesAy() As String = e.UserState
         Select Case e.ProgressPercentage
             Case 0 'プログレスバー表示
                 'プログレスバー
@@ -1260,7 +1255,7 @@ Public Class Debug_Ld
         ' PointDataMax. Start 10 and Stop 20 give 11 + 8 = 19 records, and 20 - 10 + 8 + 1 = 19.
         ' The defaults 1 and 3000 give 3008.
         PointMax = (PointStop.Value - PointStart.Value + PointReserveDataMax + 1)
-        For I = PointStart.Value - 1 To 3007
+        For I = PointStart.Value - 1 To PointDataMax + PointReserveDataMax - 1
             ' Takes record numbers up to Stop and always the reserve records 3001 to 3008. Records
             ' between Stop and 3000 are skipped.
             If I < PointStop.Value Or I >= PointDataMax Then
@@ -1394,8 +1389,7 @@ Public Class Debug_Ld
         ' Same scheme as the point read, with 5000 records and the 8 reserve records 5001 to 5008.
         ' The defaults 1 and 5000 give 5008 records.
         PointMax = (TrendStop.Value - TrendStart.Value + TrendReserveDataMax + 1)
-        ' 5007 is TrendDataMax + TrendReserveDataMax - 1.
-        For I = TrendStart.Value - 1 To 5007
+        For I = TrendStart.Value - 1 To TrendDataMax + TrendReserveDataMax - 1
             If I < TrendStop.Value Or I >= TrendDataMax Then
                 Dim CommandData As Byte() = New Byte(0 To 256) {}
                 Dim RecvResultCode As String = ""
@@ -2062,10 +2056,8 @@ Public Class Debug_Ld
         ' count only for single-byte characters; every command built in this form is made of
         ' letters, digits, commas and minus signs.
         Dim SendData As Byte() = New Byte(0 To 256) {}
-        Dim SendDatab As Byte() = New Byte(0 To 256) {}
         Dim I As Integer
-        Dim WkStr As String = Command
-        SendDatab = System.Text.Encoding.GetEncoding(932).GetBytes(WkStr)
+        Dim SendDatab As Byte() = System.Text.Encoding.GetEncoding(932).GetBytes(Command)
         For I = 1 To CommLength
             SendData(I) = SendDatab(I - 1)
         Next
