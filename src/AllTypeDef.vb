@@ -1,9 +1,9 @@
 ''' <summary>
 ''' Values shared across the program. FullPath is the folder the TestData folders are built
-''' under; dubs is the copy of the receive pool that UsbRecv keeps, sized like its other
-''' 257-byte buffers.
+''' under; RecvDataPoolCopy is the copy of the receive pool that UsbRecv keeps, sized like its
+''' other 257-byte buffers.
 ''' </summary>
 Public Module AllTypeDef
     Public FullPath As String
-    Public dubs(0 To 256) As Byte
+    Public RecvDataPoolCopy(0 To 256) As Byte
 End Module

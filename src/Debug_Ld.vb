@@ -2245,7 +2245,7 @@ Public Class Debug_Ld
                         Else
                             Dim RecvData_Num As Integer
                             For RecvData_Num = 0 To RecvUsb.RecvDataPoolNum - 1
-                                dubs(RecvData_Num) = RecvUsb.RecvDataPool(RecvData_Num)
+                                RecvDataPoolCopy(RecvData_Num) = RecvUsb.RecvDataPool(RecvData_Num)
                             Next
                             RecvUsb.RecvDataBuff(RecvUsb.RecvDataBuffNum) = RecvUsb.RecvDataPool(RecvByte)
                             RecvUsb.RecvDataBuffNum += 1
